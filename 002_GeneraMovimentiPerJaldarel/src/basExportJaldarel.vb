@@ -41,9 +41,8 @@ Module basExportJaldarel
         Dim TipoRegistrazione As String
         Dim Descrizione As String
         Dim RsCondo As New Recordset
-        ' After GestioneERRORE runs, Resume Next continues at the statement after the one that
-        ' failed. A bad row is reported but the export goes on, and the files may be
-        ' incomplete.
+        ' After GestioneERRORE runs, the export stops: the files written so far are closed,
+        ' and nothing is zipped or reported as done.
         On Error GoTo EXPORTErr
         ScrittoFileDIlog = False
         Dim i As Integer
@@ -569,9 +568,9 @@ Module basExportJaldarel
 
         Do Until RsPn.EOF
 
-            StringaIvaSemplificata(1) = UCase(FormattaStringaCPosizionali(RsPn.Fields("CODICEANA").Value, 6, "AN"))
-            StringaIvaSemplificata(2) = FormattaStringaCPosizionali(RsPn.Fields("CODICEFISCALE").Value, 16, "AN")
-            StringaIvaSemplificata(3) = FormattaStringaCPosizionali(RsPn.Fields("PARTITAIVA").Value, 11, "AN")
+            StringaIvaSemplificata(1) = UCase(FormattaStringaCPosizionali(RsPn.Fields("CODICEANA").Value & "", 6, "AN"))
+            StringaIvaSemplificata(2) = FormattaStringaCPosizionali(RsPn.Fields("CODICEFISCALE").Value & "", 16, "AN")
+            StringaIvaSemplificata(3) = FormattaStringaCPosizionali(RsPn.Fields("PARTITAIVA").Value & "", 11, "AN")
             StringaIvaSemplificata(4) = "S"
             ' The type stays "S" unless the trimmed fiscal code is 16 characters. In that
             ' case, a leading 8 or 9 gives "A", an 11-character VAT number gives "D", and
@@ -592,12 +591,12 @@ Module basExportJaldarel
                 End If
             End If
 
-            StringaIvaSemplificata(5) = FormattaStringaCPosizionali(RsPn.Fields("RAGIONESOCIALE").Value, 50, "AN")
+            StringaIvaSemplificata(5) = FormattaStringaCPosizionali(RsPn.Fields("RAGIONESOCIALE").Value & "", 50, "AN")
 
-            StringaIvaSemplificata(6) = FormattaStringaCPosizionali(RsPn.Fields("INDIRIZZO").Value, 28, "AN")
-            StringaIvaSemplificata(7) = FormattaStringaCPosizionali(RsPn.Fields("NUMEROCIVICO").Value, 7, "AN")
-            StringaIvaSemplificata(8) = FormattaStringaCPosizionali(RsPn.Fields("COMUNE").Value, 35, "AN")
-            StringaIvaSemplificata(9) = FormattaStringaCPosizionali(RsPn.Fields("CAP").Value, 5, "NU")
+            StringaIvaSemplificata(6) = FormattaStringaCPosizionali(RsPn.Fields("INDIRIZZO").Value & "", 28, "AN")
+            StringaIvaSemplificata(7) = FormattaStringaCPosizionali(RsPn.Fields("NUMEROCIVICO").Value & "", 7, "AN")
+            StringaIvaSemplificata(8) = FormattaStringaCPosizionali(RsPn.Fields("COMUNE").Value & "", 35, "AN")
+            StringaIvaSemplificata(9) = FormattaStringaCPosizionali(RsPn.Fields("CAP").Value & "", 5, "NU")
             If Len(StringaIvaSemplificata(9)) = 0 Then
                 StringaIvaSemplificata(9) = "00000"
             End If
@@ -631,15 +630,18 @@ Module basExportJaldarel
             Destinazione = Destinazione & "\"
         End If
 
-        ' Zip failures are reported inside CreaFileZip only; nothing is returned here.
-        CreaFileZip(Destinazione & "S2S.zip")
-        MsgBox("Exportazione files terminata con successo.", MsgBoxStyle.Information, "Export")
+        ' Zip failures are reported inside CreaFileZip, which then returns False.
+        If CreaFileZip(Destinazione & "S2S.zip") Then
+            MsgBox("Exportazione files terminata con successo.", MsgBoxStyle.Information, "Export")
+        End If
 
         Exit Sub
 EXPORTErr:
         GestioneERRORE("Export B.Point")
 
-        Resume Next
+        If Not objWriterMOV Is Nothing Then objWriterMOV.Close()
+        If Not objWriterIVA Is Nothing Then objWriterIVA.Close()
+        If Not objwriter2 Is Nothing Then objwriter2.Close()
     End Sub
 
     ''' <summary>
@@ -703,9 +705,9 @@ EXPORTErr:
 
     ''' <summary>
     ''' Zips every file in the temp export folder into NomeFileZip. On failure it shows
-    ''' LastErrorText and returns.
+    ''' LastErrorText and returns False.
     ''' </summary>
-    Private Sub CreaFileZip(ByVal NomeFileZip As String)
+    Private Function CreaFileZip(ByVal NomeFileZip As String) As Boolean
         Dim DirTMP As String = System.Environment.GetEnvironmentVariable("TEMP") & "\AbacoApp"
         Dim success As Boolean
         Dim zip As New Chilkat.Zip()
@@ -716,7 +718,7 @@ EXPORTErr:
         success = zip.UnlockComponent("YOUR_CHILKAT_UNLOCK_CODE")
         If (success <> True) Then
             MsgBox(zip.LastErrorText, MsgBoxStyle.Information, "Controllo:")
-            Exit Sub
+            Exit Function
         End If
 
         zip.NewZip(NomeFileZip)
@@ -724,7 +726,7 @@ EXPORTErr:
         success = zip.AppendFiles(DirTMP, True)
         If (success <> True) Then
             MsgBox(zip.LastErrorText, MsgBoxStyle.Critical, "Controllo:")
-            Exit Sub
+            Exit Function
         End If
 
         success = zip.WriteZipAndClose()
@@ -732,8 +734,9 @@ EXPORTErr:
         If (success <> True) Then
             MsgBox(zip.LastErrorText, MsgBoxStyle.Critical, "Controllo:")
         End If
+        CreaFileZip = success
 
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Pads or cuts a value to a fixed width. "AN" left-aligns and space-pads to Lung, so
@@ -808,7 +811,7 @@ EXPORTErr:
                 End If
 
                 If Len(Stringa) > Lung Then
-                    Stringa = Mid(Stringa, (Len(Stringa) - Lung), Lung)
+                    Stringa = Mid(Stringa, (Len(Stringa) - Lung) + 1, Lung)
                 End If
 
                 StringaAppoggio = ""

@@ -82,8 +82,9 @@ Public Class ProveExport
 
     <Fact>
     Sub LExportOrdinarioScriveMovimentiIvaEClienti()
-        ' The zip component's licence check refuses the placeholder code; the export still ends.
-        Assert.Equal({"Controllo:", "Export"}, Esporta(False, "", False))
+        ' The zip component's licence check refuses the placeholder code: that is reported, and
+        ' the export is not called done.
+        Assert.Equal({"Controllo:"}, Esporta(False, "", False))
 
         Dim Movim = Righe("movim")
         Assert.Equal(9, Movim.Length)
@@ -112,6 +113,43 @@ Public Class ProveExport
         Assert.All(Clisisp, Sub(R) Assert.Equal(302, R.Length))
         Assert.Equal({"ACME  S", "BIANCHD", "CONDOMA", "ROSSI0P"}, Clisisp.Select(Function(R) Left(R, 6) & Mid(R, 34, 1)))
         Assert.Equal("ROSSI0RSSMRA80A01H501U" & Space(11) & "P" & "Mario Rossi".PadRight(50) & "Via Roma".PadRight(28) & "1      " & "Roma".PadRight(35) & "00187" & Space(143), Clisisp(3))
+    End Sub
+
+    <Fact>
+    Sub UnNumeroTroppoLungoEUnClienteConCampiVuotiNonPrendonoValoriAltrui()
+        Using Db As New SqliteConnection("Data Source=" & IO.Path.Combine(Cartella, "TMP.mdb"))
+            Db.Open()
+            Inserisci(Db, "PN", 4, 1, #3/8/2024#, "Fattura", "12345678", "CLIENTE", "ZETA", 11, 0, "", "10")
+            Inserisci(Db, "IVA", 4, 1, 10, 1, "10")
+            Inserisci(Db, "CLIENTI", "ZETA", DBNull.Value, DBNull.Value, "Zeta", DBNull.Value, DBNull.Value, DBNull.Value, DBNull.Value)
+        End Using
+        Esporta(False, "", False)
+
+        ' An 8-digit document number keeps its last seven digits, as protocol and as number.
+        Dim Movim = Righe("movim")
+        Assert.Equal("2345678", Mid(Movim(9), 118, 7))
+        Assert.Equal("2345678", Mid(Movim(9), 187, 7))
+        ' Empty columns are written blank (CAP as zeros), not with the previous customer's values.
+        Assert.Equal("ZETA  " & Space(27) & "S" & "Zeta".PadRight(50) & Space(70) & "00000" & Space(143), Righe("clisisp")(3))
+    End Sub
+
+    <Fact>
+    Sub UnErroreFermaLExportSenzaDirloRiuscito()
+        Using Db As New SqliteConnection("Data Source=" & IO.Path.Combine(Cartella, "TMP.mdb"))
+            Db.Open()
+            Inserisci(Db, "PN", 4, 1, #3/8/2024#, "Fattura", DBNull.Value, "CLIENTE", "ZETA", 11, 0, "", "10")
+            Inserisci(Db, "IVA", 4, 1, 10, 1, "10")
+        End Using
+        Dim Registro = Application.StartupPath & "\GMO.txt"
+        Dim Prima = IO.File.Exists(Registro)
+        Dim Messaggi = Esporta(False, "", False)
+        If Not Prima Then IO.File.Delete(Registro)
+
+        ' The error is reported and the export stops there: the files are closed without a
+        ' record carrying the previous document's number, and nothing is zipped or called done.
+        Assert.Equal(1, Messaggi.Count)
+        Assert.EndsWith("Export B.Point", Messaggi(0))
+        Assert.Equal(9, Righe("movim").Length)
     End Sub
 
     <Fact>
