@@ -4,8 +4,6 @@ Imports Chilkat
 Imports ADODB
 
 Module basExportJaldarel
-    Private ScrittoFileDIlog As Boolean
-
     ''' <summary>
     ''' Exports accounting data as three fixed-width files in the temp folder (movim for
     ''' entries, ivamov for VAT lines, clisisp for customers) and zips them into
@@ -44,11 +42,9 @@ Module basExportJaldarel
         ' After GestioneERRORE runs, the export stops: the files written so far are closed,
         ' and nothing is zipped or reported as done.
         On Error GoTo EXPORTErr
-        ScrittoFileDIlog = False
         Dim i As Integer
 
         Cursor.Current = Cursors.WaitCursor
-        Dim StringaIvaSemp As String
         Dim rigadicimposta As Boolean
         Dim Condominio As Boolean
 
@@ -237,9 +233,7 @@ Module basExportJaldarel
                     Descrizione = Space(30)
                 End If
 
-                StringaIvaSemp = 0
                 If Len(CausaleDC) > 5 Then
-                    StringaIvaSemp = Mid(CausaleDC, 6, 1)
                     CausaleDC = Mid(CausaleDC, 1, 5)
                 End If
 
@@ -650,9 +644,6 @@ EXPORTErr:
     ''' is empty, and otherwise passes through as it is.
     ''' </summary>
     Private Function ConvContoinJaldarel(ByVal Conto As String, ByVal Tipo As Byte, ByVal Forzatura As Boolean, ByVal ContoDefault As String) As String
-        Dim R As Recordset
-        R = New Recordset
-
         Select Case UCase(Conto)
             Case "CLIENTE"
                 ConvContoinJaldarel = frmGeneraMovimentiPerJaldarel.txtDato2.Text

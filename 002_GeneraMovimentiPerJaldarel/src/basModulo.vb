@@ -14,8 +14,6 @@ Module basModulo
         fs.WriteLine("Errore nr." & Err.Number & ", " & Err.Description & Today & " " & TimeOfDay)
         fs.Flush()
         fs.Close()
-        Dim RE As Long
-        RE = Err.Number
         Dim rispo As Integer
         rispo = MsgBox("Errore N." & Err.Number & " Descrizione: " & Err.Description & " Continuare?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, "Errore: " & Err.Source & " " & NomeForm)
         If rispo = vbNo Then
