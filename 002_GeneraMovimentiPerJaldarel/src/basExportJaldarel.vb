@@ -21,7 +21,7 @@ Module basExportJaldarel
         Dim NumeroProvvisorioFattura As String
         Dim Conto As String
         Dim CodiceEsercizio As String
-        Dim ImportoSenzaSegno As String
+        Dim DareAvere As String
         Dim Data As String
         Dim Numero As String
         Dim ProtocolloRegistrazione As String
@@ -48,9 +48,9 @@ Module basExportJaldarel
         Dim rigadicimposta As Boolean
         Dim Condominio As Boolean
 
-        Dim stringaIVA1(28) As String
-        Dim StringaIVA2(25) As String
-        Dim StringaIvaSemplificata(19) As String
+        Dim StringaMovimento(28) As String
+        Dim StringaIva(25) As String
+        Dim StringaCliente(19) As String
 
         Dim TestoDaScrivere As String = ""
 
@@ -84,7 +84,7 @@ Module basExportJaldarel
         numeretto = ""
         NumeroProvvisorioFattura = ""
         CodiceEsercizio = ""
-        ImportoSenzaSegno = ""
+        DareAvere = ""
         ProtocolloRegistrazione = ""
         Numero = ""
         Data = ""
@@ -200,28 +200,28 @@ Module basExportJaldarel
                 ' from, and P/N whether it was positive or negative. If both columns are zero
                 ' and TIPOREG is not "V", both flags keep the previous row's values.
                 If RsPn.Fields("DARE").Value > 0 Then
-                    ImportoSenzaSegno = "D"
+                    DareAvere = "D"
                     Setdoppiosegno = "P"
                 ElseIf RsPn.Fields("DARE").Value < 0 Then
                     Setdoppiosegno = "N"
-                    ImportoSenzaSegno = "D"
+                    DareAvere = "D"
                 ElseIf RsPn.Fields("AVERE").Value > 0 Then
 
                     Setdoppiosegno = "P"
-                    ImportoSenzaSegno = "A"
+                    DareAvere = "A"
                 ElseIf RsPn.Fields("AVERE").Value < 0 Then
                     Setdoppiosegno = "N"
-                    ImportoSenzaSegno = "A"
+                    DareAvere = "A"
                 ElseIf TIPOREG = "V" Then 'è un saldo !!!! segno invertito
                     ' With no customer on the row, a zero line goes out as "A"; with a
                     ' customer, as "D".
                     If Len(Trim(NomeCliente)) = 0 Then
 
                         Setdoppiosegno = "P"
-                        ImportoSenzaSegno = "A"
+                        DareAvere = "A"
                     Else
                         Setdoppiosegno = "P"
-                        ImportoSenzaSegno = "D"
+                        DareAvere = "D"
                     End If
 
                 End If
@@ -242,87 +242,87 @@ Module basExportJaldarel
                 If Semplificata = True Then
 
                     If CampoClienteInIVA = True Then
-                        stringaIVA1(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                        stringaIVA1(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                        stringaIVA1(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
-                        stringaIVA1(4) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice TRASMISSIONE
-                        stringaIVA1(5) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice fisico des.
-                        stringaIVA1(6) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'codice logico des
-                        stringaIVA1(7) = TIPOREG
-                        stringaIVA1(8) = "N"
-                        stringaIVA1(9) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
-                        stringaIVA1(10) = FormattaStringaCPosizionali(RsPn.Fields("RIGO").Value, 3, "NU")
-                        stringaIVA1(11) = Format(RsPn.Fields("Data").Value, "yyMMdd")
+                        StringaMovimento(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
+                        StringaMovimento(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
+                        StringaMovimento(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                        StringaMovimento(4) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice TRASMISSIONE
+                        StringaMovimento(5) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice fisico des.
+                        StringaMovimento(6) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'codice logico des
+                        StringaMovimento(7) = TIPOREG
+                        StringaMovimento(8) = "N"
+                        StringaMovimento(9) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
+                        StringaMovimento(10) = FormattaStringaCPosizionali(RsPn.Fields("RIGO").Value, 3, "NU")
+                        StringaMovimento(11) = Format(RsPn.Fields("Data").Value, "yyMMdd")
                         ' ConvContoinJaldarel ends the program when the account it resolves is not
                         ' 6 numeric characters.
-                        stringaIVA1(12) = ConvContoinJaldarel(RsPn.Fields("Conto").Value, 1, ForzaturaConto, ContoDef) & NomeCliente ' si usa il valore della txtricavi forzare a 09
-                        stringaIVA1(13) = NumeroProvvisorioFattura
-                        stringaIVA1(14) = numeretto
-                        stringaIVA1(15) = ProtocolloRegistrazione
-                        stringaIVA1(16) = CodiceEsercizio
-                        stringaIVA1(17) = TipoRegistrazione
-                        stringaIVA1(18) = Padding
-                        stringaIVA1(19) = CausaleDC
-                        stringaIVA1(20) = "0"
-                        stringaIVA1(21) = Setdoppiosegno
+                        StringaMovimento(12) = ConvContoinJaldarel(RsPn.Fields("Conto").Value, 1, ForzaturaConto, ContoDef) & NomeCliente ' si usa il valore della txtricavi forzare a 09
+                        StringaMovimento(13) = NumeroProvvisorioFattura
+                        StringaMovimento(14) = numeretto
+                        StringaMovimento(15) = ProtocolloRegistrazione
+                        StringaMovimento(16) = CodiceEsercizio
+                        StringaMovimento(17) = TipoRegistrazione
+                        StringaMovimento(18) = Padding
+                        StringaMovimento(19) = CausaleDC
+                        StringaMovimento(20) = "0"
+                        StringaMovimento(21) = Setdoppiosegno
                         ' One of DARE or AVERE is normally zero, so the sum is the line
                         ' amount. It is made positive and turned into cents, then CLng rounds
                         ' it and it is zero-padded. For example, -12.34 becomes
                         ' "0000000001234" with "N" in the previous field.
-                        stringaIVA1(22) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RsPn.Fields("DARE").Value + RsPn.Fields("AVERE").Value) * 100, 13, "NU")
-                        stringaIVA1(23) = ImportoSenzaSegno
-                        stringaIVA1(24) = Descrizione
-                        stringaIVA1(25) = Data
-                        stringaIVA1(26) = FormattaStringaCPosizionali(Numero, 7, "AN")
-                        stringaIVA1(27) = " "
-                        stringaIVA1(28) = Space(21)
+                        StringaMovimento(22) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RsPn.Fields("DARE").Value + RsPn.Fields("AVERE").Value) * 100, 13, "NU")
+                        StringaMovimento(23) = DareAvere
+                        StringaMovimento(24) = Descrizione
+                        StringaMovimento(25) = Data
+                        StringaMovimento(26) = FormattaStringaCPosizionali(Numero, 7, "AN")
+                        StringaMovimento(27) = " "
+                        StringaMovimento(28) = Space(21)
 
                         TestoDaScrivere = ""
                         ' Slot 0 is never used. With every field at its width (6-digit
                         ' account, 6-character customer, 2-digit numeretto), the record is 215
                         ' characters.
                         For i = 1 To 28
-                            TestoDaScrivere = TestoDaScrivere & stringaIVA1(i)
+                            TestoDaScrivere = TestoDaScrivere & StringaMovimento(i)
                         Next
                         objWriterMOV.WriteLine(TestoDaScrivere)
 
                     End If
 
                 Else
-                    stringaIVA1(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                    stringaIVA1(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                    stringaIVA1(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
-                    stringaIVA1(4) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice TRASMISSIONE
-                    stringaIVA1(5) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice fisico des.
-                    stringaIVA1(6) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'codice logico des
-                    stringaIVA1(7) = TIPOREG
-                    stringaIVA1(8) = "N"
-                    stringaIVA1(9) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
-                    stringaIVA1(10) = FormattaStringaCPosizionali(RsPn.Fields("RIGO").Value, 3, "NU")
-                    stringaIVA1(11) = Format(RsPn.Fields("Data").Value, "yyMMdd")
+                    StringaMovimento(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
+                    StringaMovimento(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
+                    StringaMovimento(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                    StringaMovimento(4) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice TRASMISSIONE
+                    StringaMovimento(5) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice fisico des.
+                    StringaMovimento(6) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'codice logico des
+                    StringaMovimento(7) = TIPOREG
+                    StringaMovimento(8) = "N"
+                    StringaMovimento(9) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
+                    StringaMovimento(10) = FormattaStringaCPosizionali(RsPn.Fields("RIGO").Value, 3, "NU")
+                    StringaMovimento(11) = Format(RsPn.Fields("Data").Value, "yyMMdd")
 
-                    stringaIVA1(12) = ConvContoinJaldarel(RsPn.Fields("Conto").Value, 1, ForzaturaConto, ContoDef) & NomeCliente ' si usa il valore della txtricavi forzare a 09
+                    StringaMovimento(12) = ConvContoinJaldarel(RsPn.Fields("Conto").Value, 1, ForzaturaConto, ContoDef) & NomeCliente ' si usa il valore della txtricavi forzare a 09
 
-                    stringaIVA1(13) = NumeroProvvisorioFattura
-                    stringaIVA1(14) = numeretto
-                    stringaIVA1(15) = ProtocolloRegistrazione
-                    stringaIVA1(16) = CodiceEsercizio
-                    stringaIVA1(17) = TipoRegistrazione
-                    stringaIVA1(18) = Padding
-                    stringaIVA1(19) = CausaleDC
-                    stringaIVA1(20) = "0"
-                    stringaIVA1(21) = Setdoppiosegno
-                    stringaIVA1(22) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RsPn.Fields("DARE").Value + RsPn.Fields("AVERE").Value) * 100, 13, "NU")
-                    stringaIVA1(23) = ImportoSenzaSegno
-                    stringaIVA1(24) = Descrizione
-                    stringaIVA1(25) = Data
-                    stringaIVA1(26) = FormattaStringaCPosizionali(Numero, 7, "AN")
-                    stringaIVA1(27) = " "
-                    stringaIVA1(28) = Space(21)
+                    StringaMovimento(13) = NumeroProvvisorioFattura
+                    StringaMovimento(14) = numeretto
+                    StringaMovimento(15) = ProtocolloRegistrazione
+                    StringaMovimento(16) = CodiceEsercizio
+                    StringaMovimento(17) = TipoRegistrazione
+                    StringaMovimento(18) = Padding
+                    StringaMovimento(19) = CausaleDC
+                    StringaMovimento(20) = "0"
+                    StringaMovimento(21) = Setdoppiosegno
+                    StringaMovimento(22) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RsPn.Fields("DARE").Value + RsPn.Fields("AVERE").Value) * 100, 13, "NU")
+                    StringaMovimento(23) = DareAvere
+                    StringaMovimento(24) = Descrizione
+                    StringaMovimento(25) = Data
+                    StringaMovimento(26) = FormattaStringaCPosizionali(Numero, 7, "AN")
+                    StringaMovimento(27) = " "
+                    StringaMovimento(28) = Space(21)
 
                     TestoDaScrivere = ""
                     For i = 1 To 28
-                        TestoDaScrivere = TestoDaScrivere & stringaIVA1(i)
+                        TestoDaScrivere = TestoDaScrivere & StringaMovimento(i)
                     Next
                     objWriterMOV.WriteLine(TestoDaScrivere)
                 End If
@@ -451,92 +451,92 @@ Module basExportJaldarel
                             End
                         End If
                         rigadicimposta = True
-                        StringaIVA2(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                        StringaIVA2(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                        StringaIVA2(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
-                        StringaIVA2(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
-                        StringaIVA2(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
-                        StringaIVA2(6) = Setdoppiosegno 'Reg Sempl
-                        StringaIVA2(7) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPONIBILE").Value * 100), 13, "NU")
-                        StringaIVA2(8) = Setdoppiosegno  'Reg Sempl E. P.-N.
-                        StringaIVA2(9) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPOSTA").Value * 100), 13, "NU") 'Reg Sempl Imp
-                        StringaIVA2(10) = FormattaStringaCPosizionali(StringaCausale, 5, "NU")
-                        StringaIVA2(11) = FormattaStringaCPosizionali(RSIva.Fields("CODICEIVA").Value, 3, "AN")
-                        StringaIVA2(12) = "00" 'Cod. Regs
-                        StringaIVA2(13) = CampoContoIVAValorizzato
-                        StringaIVA2(14) = SpazioSemplificata ' spazi
-                        StringaIVA2(15) = FormattaStringaCPosizionali(Conto, 6, "AN")
-                        StringaIVA2(16) = Space(1)
-                        StringaIVA2(17) = "10000"
-                        StringaIVA2(18) = NonRilevanteIva 'Non Rilevante Iva spazio
-                        StringaIVA2(19) = SpaziIva
-                        StringaIVA2(20) = SpazioProtocollo
-                        StringaIVA2(21) = Space(2)
-                        StringaIVA2(22) = Space(22)
+                        StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
+                        StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
+                        StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                        StringaIva(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
+                        StringaIva(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
+                        StringaIva(6) = Setdoppiosegno 'Reg Sempl
+                        StringaIva(7) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPONIBILE").Value * 100), 13, "NU")
+                        StringaIva(8) = Setdoppiosegno  'Reg Sempl E. P.-N.
+                        StringaIva(9) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPOSTA").Value * 100), 13, "NU") 'Reg Sempl Imp
+                        StringaIva(10) = FormattaStringaCPosizionali(StringaCausale, 5, "NU")
+                        StringaIva(11) = FormattaStringaCPosizionali(RSIva.Fields("CODICEIVA").Value, 3, "AN")
+                        StringaIva(12) = "00" 'Cod. Regs
+                        StringaIva(13) = CampoContoIVAValorizzato
+                        StringaIva(14) = SpazioSemplificata ' spazi
+                        StringaIva(15) = FormattaStringaCPosizionali(Conto, 6, "AN")
+                        StringaIva(16) = Space(1)
+                        StringaIva(17) = "10000"
+                        StringaIva(18) = NonRilevanteIva 'Non Rilevante Iva spazio
+                        StringaIva(19) = SpaziIva
+                        StringaIva(20) = SpazioProtocollo
+                        StringaIva(21) = Space(2)
+                        StringaIva(22) = Space(22)
                         TestoDaScrivere = ""
                         ' The VAT record is 169 characters when the account is 6 characters.
                         For i = 1 To 22
-                            TestoDaScrivere = TestoDaScrivere & StringaIVA2(i)
+                            TestoDaScrivere = TestoDaScrivere & StringaIva(i)
                         Next
                         objWriterIVA.WriteLine(TestoDaScrivere)
                     End If
 
                     If rigadicimposta = False Then
-                        StringaIVA2(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                        StringaIVA2(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                        StringaIVA2(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
-                        StringaIVA2(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
-                        StringaIVA2(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
-                        StringaIVA2(6) = Setdoppiosegno
-                        StringaIVA2(7) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPONIBILE").Value * 100), 13, "NU")
-                        StringaIVA2(8) = Setdoppiosegno
-                        StringaIVA2(9) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPOSTA").Value * 100), 13, "NU")
-                        StringaIVA2(10) = FormattaStringaCPosizionali(StringaCausale, 5, "NU")
-                        StringaIVA2(11) = FormattaStringaCPosizionali(RSIva.Fields("CODICEIVA").Value, 3, "AN")
-                        StringaIVA2(12) = "00"
-                        StringaIVA2(13) = CampoContoIVAValorizzato
-                        StringaIVA2(14) = SpazioSemplificata
-                        StringaIVA2(15) = FormattaStringaCPosizionali(Conto, 6, "AN")
-                        StringaIVA2(16) = Space(1)
-                        StringaIVA2(17) = "10000"
-                        StringaIVA2(18) = NonRilevanteIva
-                        StringaIVA2(19) = SpaziIva
-                        StringaIVA2(20) = SpazioProtocollo
-                        StringaIVA2(21) = Space(2)
-                        StringaIVA2(22) = Space(22)
+                        StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
+                        StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
+                        StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                        StringaIva(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
+                        StringaIva(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
+                        StringaIva(6) = Setdoppiosegno
+                        StringaIva(7) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPONIBILE").Value * 100), 13, "NU")
+                        StringaIva(8) = Setdoppiosegno
+                        StringaIva(9) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPOSTA").Value * 100), 13, "NU")
+                        StringaIva(10) = FormattaStringaCPosizionali(StringaCausale, 5, "NU")
+                        StringaIva(11) = FormattaStringaCPosizionali(RSIva.Fields("CODICEIVA").Value, 3, "AN")
+                        StringaIva(12) = "00"
+                        StringaIva(13) = CampoContoIVAValorizzato
+                        StringaIva(14) = SpazioSemplificata
+                        StringaIva(15) = FormattaStringaCPosizionali(Conto, 6, "AN")
+                        StringaIva(16) = Space(1)
+                        StringaIva(17) = "10000"
+                        StringaIva(18) = NonRilevanteIva
+                        StringaIva(19) = SpaziIva
+                        StringaIva(20) = SpazioProtocollo
+                        StringaIva(21) = Space(2)
+                        StringaIva(22) = Space(22)
                         TestoDaScrivere = ""
                         For i = 1 To 22
-                            TestoDaScrivere = TestoDaScrivere & StringaIVA2(i)
+                            TestoDaScrivere = TestoDaScrivere & StringaIva(i)
                         Next
                         objWriterIVA.WriteLine(TestoDaScrivere)
                     End If
                 Else
                     ' For ordinary bookkeeping the account field is six spaces.
-                    StringaIVA2(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                    StringaIVA2(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                    StringaIVA2(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
-                    StringaIVA2(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
-                    StringaIVA2(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
-                    StringaIVA2(6) = Setdoppiosegno
-                    StringaIVA2(7) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPONIBILE").Value * 100), 13, "NU")
-                    StringaIVA2(8) = Setdoppiosegno
-                    StringaIVA2(9) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPOSTA").Value * 100), 13, "NU")
-                    StringaIVA2(10) = FormattaStringaCPosizionali(StringaCausale, 5, "NU")
-                    StringaIVA2(11) = FormattaStringaCPosizionali(RSIva.Fields("CODICEIVA").Value, 3, "AN")
-                    StringaIVA2(12) = "00"
-                    StringaIVA2(13) = CampoContoIVAValorizzato
-                    StringaIVA2(14) = SpazioSemplificata
-                    StringaIVA2(15) = Space(6)
-                    StringaIVA2(16) = Space(1)
-                    StringaIVA2(17) = "10000"
-                    StringaIVA2(18) = NonRilevanteIva
-                    StringaIVA2(19) = SpaziIva
-                    StringaIVA2(20) = SpazioProtocollo
-                    StringaIVA2(21) = Space(2)
-                    StringaIVA2(22) = Space(22)
+                    StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
+                    StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
+                    StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                    StringaIva(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
+                    StringaIva(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
+                    StringaIva(6) = Setdoppiosegno
+                    StringaIva(7) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPONIBILE").Value * 100), 13, "NU")
+                    StringaIva(8) = Setdoppiosegno
+                    StringaIva(9) = FormattaStringaCPosizionali(ConvertiSegnoMenoInPiu(RSIva.Fields("IMPOSTA").Value * 100), 13, "NU")
+                    StringaIva(10) = FormattaStringaCPosizionali(StringaCausale, 5, "NU")
+                    StringaIva(11) = FormattaStringaCPosizionali(RSIva.Fields("CODICEIVA").Value, 3, "AN")
+                    StringaIva(12) = "00"
+                    StringaIva(13) = CampoContoIVAValorizzato
+                    StringaIva(14) = SpazioSemplificata
+                    StringaIva(15) = Space(6)
+                    StringaIva(16) = Space(1)
+                    StringaIva(17) = "10000"
+                    StringaIva(18) = NonRilevanteIva
+                    StringaIva(19) = SpaziIva
+                    StringaIva(20) = SpazioProtocollo
+                    StringaIva(21) = Space(2)
+                    StringaIva(22) = Space(22)
                     TestoDaScrivere = ""
                     For i = 1 To 22
-                        TestoDaScrivere = TestoDaScrivere & StringaIVA2(i)
+                        TestoDaScrivere = TestoDaScrivere & StringaIva(i)
                     Next
                     objWriterIVA.WriteLine(TestoDaScrivere)
                 End If
@@ -562,52 +562,52 @@ Module basExportJaldarel
 
         Do Until RsPn.EOF
 
-            StringaIvaSemplificata(1) = UCase(FormattaStringaCPosizionali(RsPn.Fields("CODICEANA").Value & "", 6, "AN"))
-            StringaIvaSemplificata(2) = FormattaStringaCPosizionali(RsPn.Fields("CODICEFISCALE").Value & "", 16, "AN")
-            StringaIvaSemplificata(3) = FormattaStringaCPosizionali(RsPn.Fields("PARTITAIVA").Value & "", 11, "AN")
-            StringaIvaSemplificata(4) = "S"
+            StringaCliente(1) = UCase(FormattaStringaCPosizionali(RsPn.Fields("CODICEANA").Value & "", 6, "AN"))
+            StringaCliente(2) = FormattaStringaCPosizionali(RsPn.Fields("CODICEFISCALE").Value & "", 16, "AN")
+            StringaCliente(3) = FormattaStringaCPosizionali(RsPn.Fields("PARTITAIVA").Value & "", 11, "AN")
+            StringaCliente(4) = "S"
             ' The type stays "S" unless the trimmed fiscal code is 16 characters. In that
             ' case, a leading 8 or 9 gives "A", an 11-character VAT number gives "D", and
             ' anything else gives "P".
-            If Len(Trim(StringaIvaSemplificata(2))) = 16 Then
-                If Mid(Trim(StringaIvaSemplificata(2)), 1, 1) = "8" Then
-                    StringaIvaSemplificata(4) = "A"
+            If Len(Trim(StringaCliente(2))) = 16 Then
+                If Mid(Trim(StringaCliente(2)), 1, 1) = "8" Then
+                    StringaCliente(4) = "A"
                 Else
-                    If Mid(Trim(StringaIvaSemplificata(2)), 1, 1) = "9" Then
-                        StringaIvaSemplificata(4) = "A"
+                    If Mid(Trim(StringaCliente(2)), 1, 1) = "9" Then
+                        StringaCliente(4) = "A"
                     Else
-                        If Len(Trim(StringaIvaSemplificata(3))) = 11 Then
-                            StringaIvaSemplificata(4) = "D"
+                        If Len(Trim(StringaCliente(3))) = 11 Then
+                            StringaCliente(4) = "D"
                         Else
-                            StringaIvaSemplificata(4) = "P"
+                            StringaCliente(4) = "P"
                         End If
                     End If
                 End If
             End If
 
-            StringaIvaSemplificata(5) = FormattaStringaCPosizionali(RsPn.Fields("RAGIONESOCIALE").Value & "", 50, "AN")
+            StringaCliente(5) = FormattaStringaCPosizionali(RsPn.Fields("RAGIONESOCIALE").Value & "", 50, "AN")
 
-            StringaIvaSemplificata(6) = FormattaStringaCPosizionali(RsPn.Fields("INDIRIZZO").Value & "", 28, "AN")
-            StringaIvaSemplificata(7) = FormattaStringaCPosizionali(RsPn.Fields("NUMEROCIVICO").Value & "", 7, "AN")
-            StringaIvaSemplificata(8) = FormattaStringaCPosizionali(RsPn.Fields("COMUNE").Value & "", 35, "AN")
-            StringaIvaSemplificata(9) = FormattaStringaCPosizionali(RsPn.Fields("CAP").Value & "", 5, "NU")
-            If Len(StringaIvaSemplificata(9)) = 0 Then
-                StringaIvaSemplificata(9) = "00000"
+            StringaCliente(6) = FormattaStringaCPosizionali(RsPn.Fields("INDIRIZZO").Value & "", 28, "AN")
+            StringaCliente(7) = FormattaStringaCPosizionali(RsPn.Fields("NUMEROCIVICO").Value & "", 7, "AN")
+            StringaCliente(8) = FormattaStringaCPosizionali(RsPn.Fields("COMUNE").Value & "", 35, "AN")
+            StringaCliente(9) = FormattaStringaCPosizionali(RsPn.Fields("CAP").Value & "", 5, "NU")
+            If Len(StringaCliente(9)) = 0 Then
+                StringaCliente(9) = "00000"
             End If
-            StringaIvaSemplificata(10) = Space(35)
-            StringaIvaSemplificata(11) = Space(20)
-            StringaIvaSemplificata(12) = Space(20)
-            StringaIvaSemplificata(13) = Space(20)
-            StringaIvaSemplificata(14) = Space(4)
-            StringaIvaSemplificata(15) = Space(35)
-            StringaIvaSemplificata(16) = Space(2)
-            StringaIvaSemplificata(17) = Space(1)
-            StringaIvaSemplificata(18) = Space(4)
-            StringaIvaSemplificata(19) = Space(2)
+            StringaCliente(10) = Space(35)
+            StringaCliente(11) = Space(20)
+            StringaCliente(12) = Space(20)
+            StringaCliente(13) = Space(20)
+            StringaCliente(14) = Space(4)
+            StringaCliente(15) = Space(35)
+            StringaCliente(16) = Space(2)
+            StringaCliente(17) = Space(1)
+            StringaCliente(18) = Space(4)
+            StringaCliente(19) = Space(2)
             TestoDaScrivere = ""
             ' The customer record is 302 characters.
             For i = 1 To 19
-                TestoDaScrivere = TestoDaScrivere & StringaIvaSemplificata(i)
+                TestoDaScrivere = TestoDaScrivere & StringaCliente(i)
             Next
 
             objwriter2.WriteLine(TestoDaScrivere)
