@@ -34,7 +34,7 @@ Partial Class frmAbout
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label4 = New System.Windows.Forms.Label
         Me.cmdOK = New System.Windows.Forms.Button
-        Me.cmbEsci = New System.Windows.Forms.Button
+        Me.cmdVerificaAggiornamenti = New System.Windows.Forms.Button
         Me.sldPriorita = New Janus.Windows.EditControls.UITrackBar
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -142,14 +142,14 @@ Partial Class frmAbout
         Me.cmdOK.Text = "OK"
         Me.cmdOK.UseVisualStyleBackColor = True
         '
-        'cmbEsci
+        'cmdVerificaAggiornamenti
         '
-        Me.cmbEsci.Location = New System.Drawing.Point(198, 276)
-        Me.cmbEsci.Name = "cmbEsci"
-        Me.cmbEsci.Size = New System.Drawing.Size(192, 23)
-        Me.cmbEsci.TabIndex = 31
-        Me.cmbEsci.Text = "Verifica aggiornamenti in linea"
-        Me.cmbEsci.UseVisualStyleBackColor = True
+        Me.cmdVerificaAggiornamenti.Location = New System.Drawing.Point(198, 276)
+        Me.cmdVerificaAggiornamenti.Name = "cmdVerificaAggiornamenti"
+        Me.cmdVerificaAggiornamenti.Size = New System.Drawing.Size(192, 23)
+        Me.cmdVerificaAggiornamenti.TabIndex = 31
+        Me.cmdVerificaAggiornamenti.Text = "Verifica aggiornamenti in linea"
+        Me.cmdVerificaAggiornamenti.UseVisualStyleBackColor = True
         '
         'sldPriorita
         '
@@ -166,7 +166,7 @@ Partial Class frmAbout
         Me.BackColor = System.Drawing.Color.White
         Me.ClientSize = New System.Drawing.Size(473, 312)
         Me.Controls.Add(Me.sldPriorita)
-        Me.Controls.Add(Me.cmbEsci)
+        Me.Controls.Add(Me.cmdVerificaAggiornamenti)
         Me.Controls.Add(Me.cmdOK)
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.Label3)
@@ -199,6 +199,6 @@ Partial Class frmAbout
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents cmdOK As System.Windows.Forms.Button
-    Friend WithEvents cmbEsci As System.Windows.Forms.Button
+    Friend WithEvents cmdVerificaAggiornamenti As System.Windows.Forms.Button
     Friend WithEvents sldPriorita As Janus.Windows.EditControls.UITrackBar
 End Class

@@ -1,6 +1,6 @@
 Public Class frmAbout
 
-    Private Sub cmbEsci_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbEsci.Click
+    Private Sub cmdVerificaAggiornamenti_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdVerificaAggiornamenti.Click
         ControlloAggiornamentoSito(False, Me)
     End Sub
 

@@ -55,7 +55,7 @@ Public Class ProveAvvioEInformazioni
 
             IO.File.WriteAllText(FileVersione, Versione.Major & "." & Versione.Minor & "." & Versione.Revision & vbCrLf)
             Assert.Empty(ChiudendoMessaggi(Sub() ControlloAggiornamentoSito(True, Finestra)))
-            Assert.Equal({"Aggiornamenti"}, ChiudendoMessaggi(AddressOf Finestra.cmbEsci.PerformClick))
+            Assert.Equal({"Aggiornamenti"}, ChiudendoMessaggi(AddressOf Finestra.cmdVerificaAggiornamenti.PerformClick))
         Finally
             Finestra.Close()
             IO.File.Delete(FileVersione)
