@@ -242,9 +242,9 @@ Module basExportJaldarel
                 If Semplificata = True Then
 
                     If CampoClienteInIVA = True Then
-                        StringaMovimento(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                        StringaMovimento(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                        StringaMovimento(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                        StringaMovimento(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtCodiceFiscale.Text, 16, "AN")
+                        StringaMovimento(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtPartitaIva.Text, 11, "AN")
+                        StringaMovimento(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale.Text, 50, "AN")
                         StringaMovimento(4) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice TRASMISSIONE
                         StringaMovimento(5) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice fisico des.
                         StringaMovimento(6) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'codice logico des
@@ -289,9 +289,9 @@ Module basExportJaldarel
                     End If
 
                 Else
-                    StringaMovimento(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                    StringaMovimento(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                    StringaMovimento(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                    StringaMovimento(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtCodiceFiscale.Text, 16, "AN")
+                    StringaMovimento(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtPartitaIva.Text, 11, "AN")
+                    StringaMovimento(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale.Text, 50, "AN")
                     StringaMovimento(4) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice TRASMISSIONE
                     StringaMovimento(5) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'Codice fisico des.
                     StringaMovimento(6) = FormattaStringaCPosizionali(Right(Year(RsPn.Fields("Data").Value), 2), 2, "NU") 'codice logico des
@@ -451,9 +451,9 @@ Module basExportJaldarel
                             End
                         End If
                         rigadicimposta = True
-                        StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                        StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                        StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                        StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtCodiceFiscale.Text, 16, "AN")
+                        StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtPartitaIva.Text, 11, "AN")
+                        StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale.Text, 50, "AN")
                         StringaIva(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
                         StringaIva(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
                         StringaIva(6) = Setdoppiosegno 'Reg Sempl
@@ -482,9 +482,9 @@ Module basExportJaldarel
                     End If
 
                     If rigadicimposta = False Then
-                        StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                        StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                        StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                        StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtCodiceFiscale.Text, 16, "AN")
+                        StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtPartitaIva.Text, 11, "AN")
+                        StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale.Text, 50, "AN")
                         StringaIva(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
                         StringaIva(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
                         StringaIva(6) = Setdoppiosegno
@@ -512,9 +512,9 @@ Module basExportJaldarel
                     End If
                 Else
                     ' For ordinary bookkeeping the account field is six spaces.
-                    StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale1.Text, 16, "AN")
-                    StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtRagioneSociale2.Text, 11, "AN")
-                    StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale0.Text, 50, "AN")
+                    StringaIva(1) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtCodiceFiscale.Text, 16, "AN")
+                    StringaIva(2) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.txtPartitaIva.Text, 11, "AN")
+                    StringaIva(3) = FormattaStringaCPosizionali(frmGeneraMovimentiPerJaldarel.cmbRagioneSociale.Text, 50, "AN")
                     StringaIva(4) = FormattaStringaCPosizionali(RS.Fields("NTESTATA").Value, 7, "NU")
                     StringaIva(5) = FormattaStringaCPosizionali(RSIva.Fields("RIGO").Value, 2, "NU")
                     StringaIva(6) = Setdoppiosegno

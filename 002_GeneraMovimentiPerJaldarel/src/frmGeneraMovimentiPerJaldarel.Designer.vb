@@ -23,11 +23,11 @@ Partial Class frmGeneraMovimentiPerJaldarel
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.Label1 = New System.Windows.Forms.Label
-        Me.cmbRagioneSociale0 = New System.Windows.Forms.ComboBox
+        Me.cmbRagioneSociale = New System.Windows.Forms.ComboBox
         Me.Label2 = New System.Windows.Forms.Label
-        Me.txtRagioneSociale1 = New System.Windows.Forms.TextBox
+        Me.txtCodiceFiscale = New System.Windows.Forms.TextBox
         Me.Label3 = New System.Windows.Forms.Label
-        Me.txtRagioneSociale2 = New System.Windows.Forms.TextBox
+        Me.txtPartitaIva = New System.Windows.Forms.TextBox
         Me.Label4 = New System.Windows.Forms.Label
         Me.txtDato0 = New System.Windows.Forms.TextBox
         Me.Label5 = New System.Windows.Forms.Label
@@ -60,12 +60,12 @@ Partial Class frmGeneraMovimentiPerJaldarel
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "Ragione sociale:"
         '
-        'cmbRagioneSociale0
+        'cmbRagioneSociale
         '
-        Me.cmbRagioneSociale0.Location = New System.Drawing.Point(210, 12)
-        Me.cmbRagioneSociale0.Name = "cmbRagioneSociale0"
-        Me.cmbRagioneSociale0.Size = New System.Drawing.Size(250, 20)
-        Me.cmbRagioneSociale0.TabIndex = 1
+        Me.cmbRagioneSociale.Location = New System.Drawing.Point(210, 12)
+        Me.cmbRagioneSociale.Name = "cmbRagioneSociale"
+        Me.cmbRagioneSociale.Size = New System.Drawing.Size(250, 20)
+        Me.cmbRagioneSociale.TabIndex = 1
         '
         'Label2
         '
@@ -75,12 +75,12 @@ Partial Class frmGeneraMovimentiPerJaldarel
         Me.Label2.TabIndex = 2
         Me.Label2.Text = "Codice fiscale:"
         '
-        'txtRagioneSociale1
+        'txtCodiceFiscale
         '
-        Me.txtRagioneSociale1.Location = New System.Drawing.Point(210, 39)
-        Me.txtRagioneSociale1.Name = "txtRagioneSociale1"
-        Me.txtRagioneSociale1.Size = New System.Drawing.Size(250, 20)
-        Me.txtRagioneSociale1.TabIndex = 3
+        Me.txtCodiceFiscale.Location = New System.Drawing.Point(210, 39)
+        Me.txtCodiceFiscale.Name = "txtCodiceFiscale"
+        Me.txtCodiceFiscale.Size = New System.Drawing.Size(250, 20)
+        Me.txtCodiceFiscale.TabIndex = 3
         '
         'Label3
         '
@@ -90,12 +90,12 @@ Partial Class frmGeneraMovimentiPerJaldarel
         Me.Label3.TabIndex = 4
         Me.Label3.Text = "Partita IVA:"
         '
-        'txtRagioneSociale2
+        'txtPartitaIva
         '
-        Me.txtRagioneSociale2.Location = New System.Drawing.Point(210, 66)
-        Me.txtRagioneSociale2.Name = "txtRagioneSociale2"
-        Me.txtRagioneSociale2.Size = New System.Drawing.Size(250, 20)
-        Me.txtRagioneSociale2.TabIndex = 5
+        Me.txtPartitaIva.Location = New System.Drawing.Point(210, 66)
+        Me.txtPartitaIva.Name = "txtPartitaIva"
+        Me.txtPartitaIva.Size = New System.Drawing.Size(250, 20)
+        Me.txtPartitaIva.TabIndex = 5
         '
         'Label4
         '
@@ -296,11 +296,11 @@ Partial Class frmGeneraMovimentiPerJaldarel
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.txtDato0)
         Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.txtRagioneSociale2)
+        Me.Controls.Add(Me.txtPartitaIva)
         Me.Controls.Add(Me.Label2)
-        Me.Controls.Add(Me.txtRagioneSociale1)
+        Me.Controls.Add(Me.txtCodiceFiscale)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.cmbRagioneSociale0)
+        Me.Controls.Add(Me.cmbRagioneSociale)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.Name = "frmGeneraMovimentiPerJaldarel"
@@ -311,11 +311,11 @@ Partial Class frmGeneraMovimentiPerJaldarel
 
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents cmbRagioneSociale0 As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbRagioneSociale As System.Windows.Forms.ComboBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents txtRagioneSociale1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtCodiceFiscale As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents txtRagioneSociale2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtPartitaIva As System.Windows.Forms.TextBox
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents txtDato0 As System.Windows.Forms.TextBox
     Friend WithEvents Label5 As System.Windows.Forms.Label

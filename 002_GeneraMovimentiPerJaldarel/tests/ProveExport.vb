@@ -59,9 +59,9 @@ Public Class ProveExport
     ''' <summary>Fills the main window, clicks its button and returns the captions of the messages.</summary>
     Private Function Esporta(ByVal Semplificata As Boolean, ByVal ProtocolloPart As String, ByVal ForzaturaConto As Boolean) As List(Of String)
         Finestra.Show()
-        Finestra.cmbRagioneSociale0.Text = "STUDIO ROSSI SRL"
-        Finestra.txtRagioneSociale1.Text = "01234567890"
-        Finestra.txtRagioneSociale2.Text = "01234567890"
+        Finestra.cmbRagioneSociale.Text = "STUDIO ROSSI SRL"
+        Finestra.txtCodiceFiscale.Text = "01234567890"
+        Finestra.txtPartitaIva.Text = "01234567890"
         Finestra.txtDato0.Text = "100"
         Finestra.txtDato1.Text = "120"
         Finestra.txtDato2.Text = "110100"
