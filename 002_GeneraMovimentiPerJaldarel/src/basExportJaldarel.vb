@@ -633,9 +633,9 @@ Module basExportJaldarel
 EXPORTErr:
         GestioneERRORE("Export B.Point")
 
-        If Not objWriterMOV Is Nothing Then objWriterMOV.Close()
-        If Not objWriterIVA Is Nothing Then objWriterIVA.Close()
-        If Not objwriter2 Is Nothing Then objwriter2.Close()
+        If objWriterMOV IsNot Nothing Then objWriterMOV.Close()
+        If objWriterIVA IsNot Nothing Then objWriterIVA.Close()
+        If objwriter2 IsNot Nothing Then objwriter2.Close()
     End Sub
 
     ''' <summary>
